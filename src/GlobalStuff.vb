@@ -417,8 +417,118 @@ Public Module GlobalStuff
 			End If
 		End Sub
 		
+		Public Sub LoadActorInfo()
+			'Reads the properties requiring changes back into the ActorInfo values
+			Me.Info.Location = New GlobalStuff.Vector(GetProp("Location"), 0, 0, 0)
+			Me.Info.PrePivot = New GlobalStuff.Vector(GetProp("PrePivot"), 0, 0, 0)
+			Me.Info.Rotation = New GlobalStuff.Rotator(GetProp("Rotation"))
+			Me.Info.MainScale = LoadScale(GetProp("MainScale"))
+			Me.Info.PostScale = LoadScale(GetProp("PostScale"))
+			Me.Info.IsHiddenEd = StrEq(GetProp("bHiddenEd"), "True")
+			Me.Info.IsMover = StrEq(Me.Class, "Mover")
+			UpdateRenderInfo
+		End Sub
+		Private Shared Function LoadScale(propString As String) As GlobalStuff.Scale
+			'The form Scale.ToString writes; what is absent stays as in the identity
+			Dim result As GlobalStuff.Scale = GlobalStuff.Scale.Identity
+			result.Factor = New GlobalStuff.Vector(propString, 1, 1, 1)
+			Dim axis As String = GetStructValue(propString, "SheerAxis")
+			If axis <> "" Then result.SheerAxis = CType([Enum].Parse(GetType(ESheerAxis), axis, True), ESheerAxis)
+			Dim rate As String = GetStructValue(propString, "SheerRate")
+			If rate <> "" Then result.SheerRate = CSng(StrToNum(rate))
+			Return result
+		End Function
+		
+		Public Sub UpdateRenderInfo()
+			'Works out where and how the actor is drawn
+			If Me.Model Is Nothing Then
+				Me.Info.RenderedSprite = GetSprite()
+				Me.Info.SpriteSize = New SizeF(Me.Info.RenderedSprite.Width, Me.Info.RenderedSprite.Height)
+				Me.Info.RenderedBounds = New RectangleF(Me.Info.Location.X - Me.Info.SpriteSize.Width / 2, Me.Info.Location.Y - Me.Info.SpriteSize.Height / 2, Me.Info.SpriteSize.Width, Me.Info.SpriteSize.Height)
+				Return
+			End If
+			
+			'The model is placed the same way TransformPermamently places it, on a copy
+			Dim placed As GlobalStuff.Model = Me.Model.Clone
+			placed.TransformPermamently(Me, True)
+			
+			Dim rendered As New GlobalStuff.RenderedModel()
+			Dim bounds As RectangleF = RectangleF.Empty
+			Dim first As Boolean = True
+			For Each poly As GlobalStuff.Polygon In placed.PolyList
+				Dim rPoly As New GlobalStuff.RenderedPoly()
+				rPoly.Verts = poly.Verts.ConvertAll(Function(v) New PointF(v.X, v.Y)).ToArray
+				For Each pt As PointF In rPoly.Verts
+					If first Then
+						bounds = New RectangleF(pt, SizeF.Empty)
+						first = False
+					Else
+						bounds = RectangleF.FromLTRB(Min(bounds.Left, pt.X), Min(bounds.Top, pt.Y), Max(bounds.Right, pt.X), Max(bounds.Bottom, pt.Y))
+					End If
+				Next
+				rendered.Polys.Add(rPoly)
+			Next
+			
+			If Me.Info.IsMover Then
+				rendered.Color = EBrushColor.Mover
+			ElseIf GetProp("CsgOper") = "CSG_Subtract" Then
+				rendered.Color = EBrushColor.Subtract
+			ElseIf GetProp("CsgOper") = "CSG_Add" Then
+				Select Case GetSolidity()
+					Case ESolidity.Semisolid
+						rendered.Color = EBrushColor.Semisolid
+					Case ESolidity.Nonsolid
+						rendered.Color = EBrushColor.Nonsolid
+					Case Else
+						rendered.Color = EBrushColor.Add
+				End Select
+			Else
+				rendered.Color = EBrushColor.None
+			End If
+			
+			Me.Info.RenderedModel = rendered
+			Me.Info.RenderedBounds = bounds
+		End Sub
+		Private Function GetSprite() As Bitmap
+			Select Case Me.Class
+				Case "Light" : Return My.Resources.S_Light
+				Case "PlayerStart" : Return My.Resources.S_Player
+				Case "ZoneInfo" : Return My.Resources.S_ZoneInfo
+				Case "Trigger" : Return My.Resources.S_Trigger
+				Case "Teleporter" : Return My.Resources.S_Teleport
+				Case "SpecialEvent" : Return My.Resources.S_SpecialEvent
+				Case "Counter" : Return My.Resources.S_Counter
+				Case "Dispatcher" : Return My.Resources.S_Dispatcher
+				Case "PatrolPoint" : Return My.Resources.S_Patrol
+				Case "InterpolationPoint" : Return My.Resources.S_Interp
+				Case "Keypoint" : Return My.Resources.S_Keypoint
+				Case "AlarmPoint" : Return My.Resources.S_Alarm
+				Case "AmbientSound" : Return My.Resources.S_Ambient
+				Case "SpawnPoint" : Return My.Resources.S_SpawnP
+				Case "Pawn" : Return My.Resources.S_Pawn
+				Case "Inventory" : Return My.Resources.S_Inventory
+				Case "Pickup" : Return My.Resources.S_Pickup
+				Case "Weapon" : Return My.Resources.S_Weapon
+				Case "Ammo" : Return My.Resources.S_Ammo
+				Case Else : Return My.Resources.S_Actor
+			End Select
+		End Function
+		
+		Public Sub TransformPermamently(complete As Boolean)
+			'Moves the transform into the verts, so the brush stays where it is drawn
+			Me.Model.TransformPermamently(Me, complete)
+			Me.Info.Rotation = New GlobalStuff.Rotator(0, 0, 0)
+			Me.Info.MainScale = GlobalStuff.Scale.Identity
+			Me.Info.PostScale = GlobalStuff.Scale.Identity
+			If complete Then
+				Me.Info.Location = GlobalStuff.Vector.Zero
+				Me.Info.PrePivot = GlobalStuff.Vector.Zero
+			End If
+			UpdateRenderInfo
+		End Sub
+		
 		Public Function Clone() As GlobalStuff.Actor
-			Dim result As New GlobalStuff.Actor()
+			Dim result As New GlobalStuff.Actor([Class], Name)
 			result.Properties.AddRange( Properties )
 			If Model IsNot Nothing Then result.Model = Model.Clone
 			result.Info = Me.Info.Clone
@@ -895,8 +1005,8 @@ Public Module GlobalStuff
 		'Rotation of the actor
 		Public Rotation As GlobalStuff.Rotator
 		'Scale & Sheer of the actor
-		Public MainScale As GlobalStuff.Scale
-		Public PostScale As GlobalStuff.Scale
+		Public MainScale As GlobalStuff.Scale = GlobalStuff.Scale.Identity
+		Public PostScale As GlobalStuff.Scale = GlobalStuff.Scale.Identity
 		Public PrePivot As GlobalStuff.Vector
 		
 		'Temporary

@@ -130,15 +130,15 @@ Public Class Viewport
         If Not act.Model Is Nothing Then
             With act.Info.RenderedModel
                 Select Case .Color
-                    Case EBrushColor.Grey
+                    Case EBrushColor.Add
                         pen.Color = Color.FromArgb(63, 63, 127)
-                    Case EBrushColor.Yellow
+                    Case EBrushColor.Subtract
                         pen.Color = Color.FromArgb(127, 96, 31)
-                    Case EBrushColor.Red
+                    Case EBrushColor.Semisolid
                         pen.Color = Color.FromArgb(111, 74, 78)
-                    Case EBrushColor.Cyan
+                    Case EBrushColor.Nonsolid
                         pen.Color = Color.FromArgb(31, 96, 16)
-                    Case EBrushColor.Purple
+                    Case EBrushColor.Mover
                         pen.Color = Color.FromArgb(127, 0, 127)
                     Case Else
                         pen.Color = Color.Black
@@ -178,6 +178,11 @@ Public Class Viewport
         ResetCamera()
         ' Lets listeners show the starting zoom.
         RaiseEvent CameraScaleChanged()
+    End Sub
+    Private Sub ResetCamera()
+        ' The world origin at the center, one screen pixel per world unit.
+        CameraPosition = PointF.Empty
+        CameraScaleLog = 0
     End Sub
     Private Sub Viewport_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseWheel
         If e.Delta > 0 Then
@@ -770,6 +775,18 @@ Public Class Viewport
         ' the form.
         Dim newPos As New Vector(InitialRoundedWorldPos.X, InitialRoundedWorldPos.Y, Convert.ToSingle(My.Forms.Form1.nuZPos.Value))
         ActorPasteAt(newPos)
+        Me.Refresh()
+    End Sub
+
+    Private Sub AddActorHere(ByVal className As String)
+        ' Placed at the snapped point of the right-click, standing on the floor of the Z range.
+        Dim act As New Actor(className, className)
+        Dim listed As ActorClass = ActorClasses.Find(Function(c As ActorClass) c.ClassName = className)
+        Dim collisionHeight As Single = 0
+        If listed IsNot Nothing AndAlso listed.CollisionHeight <> "" Then collisionHeight = StrToNum(listed.CollisionHeight)
+        act.Info.Location = New Vector(InitialRoundedWorldPos.X, InitialRoundedWorldPos.Y, Globals.ZPos - Globals.Height / 2 + collisionHeight)
+        act.UpdateRenderInfo()
+        Level.Actors.Add(act)
         Me.Refresh()
     End Sub
 
