@@ -95,3 +95,33 @@ Friend Module UI
         Return list(list.Count - 1)
     End Function
 End Module
+
+Friend Module Viewing
+    ''' <summary>A right-click at a world point; returns the context menu it showed, closed again.</summary>
+    Public Function RightClick(ByVal vp As Viewport, ByVal x As Single, ByVal y As Single) As ContextMenu
+        Dim shown As ContextMenu = Nothing
+        For Each menu As ContextMenu In {vp.ActorContextMenu, vp.LevelContextMenu}
+            Dim popup As EventHandler = Sub(sender, e)
+                                            shown = CType(sender, ContextMenu)
+                                            WhenShown(Sub() CloseMenu(shown))
+                                        End Sub
+            AddHandler menu.Popup, popup
+        Next
+        Click(vp, MouseButtons.Right, x, y)
+        Return shown
+    End Function
+
+    ''' <summary>Whether the viewport paints the colour within a pixel of a world point.</summary>
+    Public Function ColourNear(ByVal vp As Viewport, ByVal world As PointF, ByVal colour As Color) As Boolean
+        Using bmp As New Bitmap(vp.Width, vp.Height)
+            vp.DrawToBitmap(bmp, New Rectangle(0, 0, vp.Width, vp.Height))
+            Dim pt As PointF = vp.CoordsToScreen(world)
+            For x As Integer = CInt(pt.X) - 1 To CInt(pt.X) + 1
+                For y As Integer = CInt(pt.Y) - 1 To CInt(pt.Y) + 1
+                    If bmp.GetPixel(x, y).ToArgb() = colour.ToArgb() Then Return True
+                Next
+            Next
+        End Using
+        Return False
+    End Function
+End Module
