@@ -27,7 +27,7 @@ Public Class ViewportTests
     End Sub
 
     <Fact>
-    Public Sub AddLightHerePlacesADrawnAndSavedLight()
+    Public Sub AddLightPathNodeAndPlayerStartHere()
         WithWindow(Sub(form)
                        Dim vp As Viewport = form.Viewport1
                        Assert.Same(vp.LevelContextMenu, RightClick(vp, 62, -30))
@@ -40,6 +40,10 @@ Public Class ViewportTests
                        Dim saved As String = Level.ToString()
                        Assert.Contains("Begin Actor Class=Light Name=Light", saved)
                        Assert.Contains("Location=(X=64.000000,Y=-32.000000,Z=-128.000000)", saved)
+                       vp.menuAddPathNode.PerformClick()
+                       Assert.Equal("PathNode", Added(Level.Actors).Class)
+                       vp.menuAddPlayerStart.PerformClick()
+                       Assert.Equal("PlayerStart", Added(Level.Actors).Class)
                    End Sub)
     End Sub
 
