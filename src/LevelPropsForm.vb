@@ -11,12 +11,16 @@ Public Class LevelPropsForm
 			form.LevelInfo = act
 			form.FillBoxes()
 			form.ShowDialog()
-			form.WriteBack("Title", form.tbTitle.Text, True)
-			form.WriteBack("Author", form.tbAuthor.Text, True)
-			form.WriteBack("IdealPlayerCount", form.tbIdealPlayerCount.Text, True)
-			form.WriteBack("LevelEnterText", form.tbLevelEnterText.Text, True)
-			form.WriteBack("Song", form.tbSong.Text, False)
+			form.WriteBoxes()
 		End Using
+	End Sub
+
+	Private Sub WriteBoxes()
+		WriteBack("Title", tbTitle.Text, True)
+		WriteBack("Author", tbAuthor.Text, True)
+		WriteBack("IdealPlayerCount", tbIdealPlayerCount.Text, True)
+		WriteBack("LevelEnterText", tbLevelEnterText.Text, True)
+		WriteBack("Song", tbSong.Text, False)
 	End Sub
 
 	Private Sub FillBoxes()
@@ -46,7 +50,8 @@ Public Class LevelPropsForm
 	End Sub
 
 	Private Sub lnkAdvanced_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkAdvanced.LinkClicked
-		' The full property list; the boxes then show what it left.
+		' The full property list, with what was typed; the boxes then show what it left.
+		WriteBoxes()
 		Globals.LevelProperties()
 		FillBoxes()
 	End Sub

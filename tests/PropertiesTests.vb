@@ -86,18 +86,22 @@ Public Class PropertiesTests
         WithWindow(Sub(form)
                        WhenShown(Sub()
                                      Dim dialog As LevelPropsForm = OpenDialog(Of LevelPropsForm)()
+                                     dialog.tbTitle.Text = "Typed"
                                      WhenShown(Sub()
                                                    Dim advanced As ActorPropsForm = OpenDialog(Of ActorPropsForm)()
                                                    Assert.Contains("LevelInfo", advanced.Text)
+                                                   Assert.Contains("Title=""Typed""", advanced.tbProperties.Text)
                                                    advanced.tbProperties.AppendText(vbCrLf & "Author=""Advanced""")
                                                    advanced.btnOK.PerformClick()
                                                End Sub)
                                      Raise(dialog.lnkAdvanced, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(dialog.lnkAdvanced.Links(0)))
                                      Assert.Equal("Advanced", dialog.tbAuthor.Text)
+                                     Assert.Equal("Typed", dialog.tbTitle.Text)
                                      dialog.btnOK.PerformClick()
                                  End Sub)
                        form.menuLevelProps.PerformClick()
-                       Assert.Equal("""Advanced""", Level.Actors(0).GetProp("Author"))
+                       Assert.Contains("Title=""Typed""", Level.ToString())
+                       Assert.Contains("Author=""Advanced""", Level.ToString())
                    End Sub)
     End Sub
 End Class
