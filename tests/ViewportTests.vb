@@ -1,4 +1,4 @@
-''' <summary>The camera, the ruler and the level menu's Add ... here.</summary>
+''' <summary>The camera and its pan, the ruler and the level menu's Add ... here.</summary>
 Public Class ViewportTests
     <Fact>
     Public Sub OpensCentredOnTheOriginAndTheWheelZooms()
@@ -13,6 +13,19 @@ Public Class ViewportTests
                        Assert.Equal(32, vp.CameraScale)
                        Raise(vp, "OnMouseWheel", New MouseEventArgs(MouseButtons.None, 0, 0, 0, -120))
                        Assert.Equal("Zoom: 16x", form.sbpZoom.Text)
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RightDragPansKeepingThePointUnderTheCursor()
+        WithWindow(Sub(form)
+                       Dim vp As Viewport = form.Viewport1
+                       Raise(vp, "OnMouseWheel", New MouseEventArgs(MouseButtons.None, 0, 0, 0, 120))
+                       Dim grabbed As PointF = vp.CoordsFromScreen(New PointF(100, 100))
+                       Raise(vp, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, 100, 100, 0))
+                       Raise(vp, "OnMouseMove", New MouseEventArgs(MouseButtons.Right, 0, 164, 132, 0))
+                       Assert.Equal(grabbed, vp.CoordsFromScreen(New PointF(164, 132)))
+                       Assert.Equal(New PointF(grabbed.X - 32, grabbed.Y - 16), vp.CoordsFromScreen(New PointF(100, 100)))
                    End Sub)
     End Sub
 
