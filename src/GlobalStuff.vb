@@ -67,90 +67,90 @@ Public Module GlobalStuff
 		End Sub
 		Public Sub ParseStream(stream As Stream)
 			'Get a text reader for the file
-			Dim reader As New StreamReader(stream)
-			
-			'Proceed to parse text
-			Dim CurrentActor As GlobalStuff.Actor = Nothing,
-			CurrentPoly As GlobalStuff.Polygon = Nothing
-			
-			Do While Not reader.EndOfStream
-				'Get a line
-				Dim line As String = reader.ReadLine.Trim
-				Dim lineLower As String = line.ToLower
+			Using reader As New StreamReader(stream)
 				
+				'Proceed to parse text
+				Dim CurrentActor As GlobalStuff.Actor = Nothing,
+				CurrentPoly As GlobalStuff.Polygon = Nothing
 				
-				If line.StartsWith(";") Then
-					'Comment
-				
-				ElseIf lineLower.StartsWith("begin actor") Then
-					'Begin of a new actor
-					CurrentActor = New Actor()
-					CurrentActor.Class = GetStringAfter(line, "class=", " "c)
-					CurrentActor.Name = GetStringAfter(line, "name=")
+				Do While Not reader.EndOfStream
+					'Get a line
+					Dim line As String = reader.ReadLine.Trim
+					Dim lineLower As String = line.ToLower
 					
-				ElseIf LineIsAProperty(line) AndAlso CurrentActor IsNot Nothing Then
-					CurrentActor.SetProp( line.Substring(0, line.IndexOf("="c)), GetStringAfter(line, "=") )
 					
-				ElseIf lineLower = "end actor" Then
-					'End of an actor
+					If line.StartsWith(";") Then
+						'Comment
 					
-					If CurrentActor Is Nothing Then
-						HandleError("Parse error: 'End Actor' used before 'Begin Actor'")
+					ElseIf lineLower.StartsWith("begin actor") Then
+						'Begin of a new actor
+						CurrentActor = New Actor()
+						CurrentActor.Class = GetStringAfter(line, "class=", " "c)
+						CurrentActor.Name = GetStringAfter(line, "name=")
+						
+					ElseIf LineIsAProperty(line) AndAlso CurrentActor IsNot Nothing Then
+						CurrentActor.SetProp( line.Substring(0, line.IndexOf("="c)), GetStringAfter(line, "=") )
+						
+					ElseIf lineLower = "end actor" Then
+						'End of an actor
+						
+						If CurrentActor Is Nothing Then
+							HandleError("Parse error: 'End Actor' used before 'Begin Actor'")
+						Else
+							Actors.Add( CurrentActor )
+							CurrentActor = Nothing
+						End If
+						
+					ElseIf CurrentActor IsNot Nothing AndAlso lineLower.StartsWith("begin brush") Then
+						Dim name As String = GetStringAfter(line, "Name=")
+						
+						CurrentActor.Model = New Model()
+						CurrentActor.Model.Name = name
+						
+					ElseIf CurrentActor IsNot Nothing AndAlso CurrentActor.Model IsNot Nothing AndAlso lineLower.StartsWith("begin polygon") Then
+						'New polygon!
+						CurrentPoly = New Polygon()
+						If lineLower.Contains("texture=") Then
+							CurrentPoly.Texture = GetStringAfter(line, "Texture=", " "c)
+						End If
+						If lineLower.Contains("flags=") Then
+							CurrentPoly.Flags = CLng(GetStringAfter(line, "Flags=", " "c))
+						End If
+						If lineLower.Contains("item=") Then
+							CurrentPoly.Item = GetStringAfter(line, "Item=", " "c)
+						End If
+						If lineLower.Contains("link=") Then
+							CurrentPoly.Link = GetStringAfter(line, "Link=", " "c)
+						End If
+						
+					'Polygon stuff
+					ElseIf CurrentPoly IsNot Nothing AndAlso lineLower.StartsWith("origin") Then
+						CurrentPoly.Origin = ExtractVertexFromLine(line)
+					ElseIf CurrentPoly IsNot Nothing AndAlso lineLower.StartsWith("normal") Then
+						CurrentPoly.Normal = ExtractVertexFromLine(line)
+					ElseIf CurrentPoly IsNot Nothing AndAlso lineLower.StartsWith("textureu") Then
+						CurrentPoly.TextureU = ExtractVertexFromLine(line)
+					ElseIf CurrentPoly IsNot Nothing AndAlso lineLower.StartsWith("texturev") Then
+						CurrentPoly.TextureV = ExtractVertexFromLine(line)
+					ElseIf CurrentPoly IsNot Nothing AndAlso lineLower.StartsWith("pan") Then
+						CurrentPoly.UPan = CShort(GetStringAfter(lineLower, "u=", " "c))
+						CurrentPoly.VPan = CShort(GetStringAfter(lineLower, "v="))
+						
+					ElseIf CurrentPoly IsNot Nothing AndAlso lineLower.StartsWith("vertex") Then
+						CurrentPoly.Verts.Add( ExtractVertexFromLine(line) )
+						
+					ElseIf CurrentPoly IsNot Nothing And lineLower.StartsWith("end polygon") Then
+						'End of a polygon
+						
+						CurrentActor.Model.PolyList.Add( CurrentPoly )
+						CurrentPoly = Nothing
+						
 					Else
-						Actors.Add( CurrentActor )
-						CurrentActor = Nothing
+						
 					End If
-					
-				ElseIf CurrentActor IsNot Nothing AndAlso lineLower.StartsWith("begin brush") Then
-					Dim name As String = GetStringAfter(line, "Name=")
-					
-					CurrentActor.Model = New Model()
-					CurrentActor.Model.Name = name
-					
-				ElseIf CurrentActor IsNot Nothing AndAlso CurrentActor.Model IsNot Nothing AndAlso lineLower.StartsWith("begin polygon") Then
-					'New polygon!
-					CurrentPoly = New Polygon()
-					If lineLower.Contains("texture=") Then
-						CurrentPoly.Texture = GetStringAfter(line, "Texture=", " "c)
-					End If
-					If lineLower.Contains("flags=") Then
-						CurrentPoly.Flags = CLng(GetStringAfter(line, "Flags=", " "c))
-					End If
-					If lineLower.Contains("item=") Then
-						CurrentPoly.Item = GetStringAfter(line, "Item=", " "c)
-					End If
-					If lineLower.Contains("link=") Then
-						CurrentPoly.Link = GetStringAfter(line, "Link=", " "c)
-					End If
-					
-				'Polygon stuff
-				ElseIf CurrentPoly IsNot Nothing AndAlso lineLower.StartsWith("origin") Then
-					CurrentPoly.Origin = ExtractVertexFromLine(line)
-				ElseIf CurrentPoly IsNot Nothing AndAlso lineLower.StartsWith("normal") Then
-					CurrentPoly.Normal = ExtractVertexFromLine(line)
-				ElseIf CurrentPoly IsNot Nothing AndAlso lineLower.StartsWith("textureu") Then
-					CurrentPoly.TextureU = ExtractVertexFromLine(line)
-				ElseIf CurrentPoly IsNot Nothing AndAlso lineLower.StartsWith("texturev") Then
-					CurrentPoly.TextureV = ExtractVertexFromLine(line)
-				ElseIf CurrentPoly IsNot Nothing AndAlso lineLower.StartsWith("pan") Then
-					CurrentPoly.UPan = CShort(GetStringAfter(lineLower, "u=", " "c))
-					CurrentPoly.VPan = CShort(GetStringAfter(lineLower, "v="))
-					
-				ElseIf CurrentPoly IsNot Nothing AndAlso lineLower.StartsWith("vertex") Then
-					CurrentPoly.Verts.Add( ExtractVertexFromLine(line) )
-					
-				ElseIf CurrentPoly IsNot Nothing And lineLower.StartsWith("end polygon") Then
-					'End of a polygon
-					
-					CurrentActor.Model.PolyList.Add( CurrentPoly )
-					CurrentPoly = Nothing
-					
-				Else
-					
-				End If
-			Loop
-			
-			reader.Dispose
+				Loop
+				
+			End Using
 			
 			LoadActorInfos
 		End Sub
@@ -263,6 +263,9 @@ Public Module GlobalStuff
 						End If
 						If poly.Item <> "" Then
 							result.Append(" Item=" & poly.Item)
+						End If
+						If poly.Link <> "" Then
+							result.Append(" Link=" & poly.Link)
 						End If
 						result.AppendLine()
 						indent += 4

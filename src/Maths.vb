@@ -299,7 +299,7 @@ Module Maths
 					'We will discount the vertex if the line next to it is concave.
 					Dim delta As Integer = 0
 					Dim tryLeft As Boolean = Not io.GetVert(x - 1).ConcaveVert
-					Dim tryRight As Boolean = Not io.GetVert(x - 1).ConcaveVert
+					Dim tryRight As Boolean = Not io.GetVert(x + 1).ConcaveVert
 RetryDirection:
 					If tryLeft Then
 						delta = -1
@@ -365,6 +365,7 @@ RetryDirection:
 										tryLeft = False
 										GoTo RetryDirection
 									End If
+									masterfar = -1
 									Continue For
 								End If
 								Exit Do

@@ -94,6 +94,7 @@ Public Class Viewport
         g.DrawRectangle(Pens.DarkBlue, -32768, -32768, 65536, 65536)
         g.DrawLine(penAxis, -32768, 0, 32768, 0)
         g.DrawLine(penAxis, 0, -32768, 0, 32768)
+        penAxis.Dispose()
         If Globals.Level Is Nothing Then Exit Sub
 
         For Each Actor As Actor In Globals.Level.Actors
@@ -164,6 +165,7 @@ Public Class Viewport
             g.DrawImage(act.Info.RenderedSprite, act.Info.Location.X - w / 2, act.Info.Location.Y - h / 2, w, h)
             If act.Info.IsSelected Then g.DrawRectangle(Pens.Green, act.Info.Location.X - w / 2, act.Info.Location.Y - h / 2, w, h)
         End If
+        pen.Dispose()
     End Sub
 
     Private Sub Viewport_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint

@@ -60,6 +60,30 @@ Public Class DrawTests
                        Assert.Equal("CSG_Subtract", brush.GetProp("CsgOper"))
                        Assert.Single(brush.Model.PolyList)
                        Assert.Equal(New RectangleF(0, 0, 64, 64), brush.Info.RenderedBounds)
+
+                       ' A notch on each side; the cut that splits it starts at the second of two
+                       ' concave corners in a row.
+                       Dim message As Boolean = False
+                       Dim closeMessage As EventHandler = Sub()
+                                                              For Each open As Form In Application.OpenForms
+                                                                  If open IsNot form Then message = True : open.Close() : Exit For
+                                                              Next
+                                                          End Sub
+                       AddHandler Application.Idle, closeMessage
+                       For Each pt As PointF In {New PointF(0, 32), New PointF(0, 0), New PointF(96, 0), New PointF(96, 64), New PointF(64, 64), New PointF(64, 96), New PointF(96, 96), New PointF(96, 128), New PointF(0, 128), New PointF(0, 64), New PointF(32, 64), New PointF(32, 32), New PointF(0, 32)}
+                           Mouse(vp, "Move", MouseButtons.None, pt.X, pt.Y)
+                           Click(vp, MouseButtons.Left, pt.X, pt.Y)
+                       Next
+                       RemoveHandler Application.Idle, closeMessage
+                       Assert.False(message)
+                       Dim area As Single = 0
+                       For Each poly As Polygon In Added(Level.Actors).Model.PolyList
+                           For i As Integer = 0 To poly.Verts.Count - 1
+                               Dim v As Vector = poly.Verts(i), w As Vector = poly.Verts((i + 1) Mod poly.Verts.Count)
+                               area += (v.X * w.Y - w.X * v.Y) / 2
+                           Next
+                       Next
+                       Assert.Equal(10 * 32 * 32, Math.Abs(area))
                    End Sub)
     End Sub
 

@@ -14,7 +14,7 @@ End Actor
 Begin Actor Class=Brush Name=Brush3
     Begin Brush Name=Model3
         Begin PolyList
-            Begin Polygon Texture=Wall Flags=8
+            Begin Polygon Texture=Wall Flags=8 Link=0
                 Vertex 16.000000,0.000000,0.000000
                 Vertex 0.000000,16.000000,0.000000
                 Vertex 0.000000,0.000000,0.000000
@@ -51,6 +51,7 @@ End Map"
                        form.menuSave.PerformClick()
                        Dim saved As String = IO.File.ReadAllText(path)
                        Assert.Contains("Title=""Old""", saved)
+                       Assert.Contains("Begin Polygon Flags=8 Texture=Wall Link=0", saved)
                        Assert.Contains("MainScale=(Scale=(X=2.000000,Y=1.000000,Z=1.000000),SheerAxis=SHEER_ZX,SheerRate=0.000000)", saved)
                        Assert.Equal(saved, T3DMap.FromFile(path).ToString())
                    End Sub)
