@@ -61,8 +61,8 @@ Public Class DrawTests
                        Assert.Single(brush.Model.PolyList)
                        Assert.Equal(New RectangleF(0, 0, 64, 64), brush.Info.RenderedBounds)
 
-                       ' A notch on each side; the cut that splits it starts at the second of two
-                       ' concave corners in a row.
+                       ' Each notch has two concave corners in a row, each cut toward its convex
+                       ' neighbour.
                        Dim message As Boolean = False
                        Dim closeMessage As EventHandler = Sub()
                                                               For Each open As Form In Application.OpenForms
