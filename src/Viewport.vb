@@ -4,7 +4,7 @@ Imports YCorridorMaker.GlobalStuff
 Public Class Viewport
 
     Private CameraPosition As PointF
-    Public CameraScaleLog As Object
+    Public CameraScaleLog As Integer
 
     ''' <summary>
     ''' Names one vertex by actor, polygon index and vertex index; DragStartLocation is filled on
@@ -201,12 +201,11 @@ Public Class Viewport
         ' pans, box selects and paste-here.
         InitialMousePos = e.Location
         InitialCameraPos = CameraPosition
-        Dim mouseWorldPos As PointF = CoordsFromScreen(InitialMousePos)
-        InitialRoundedWorldPos = mouseWorldPos
+        InitialRoundedWorldPos = CoordsFromScreen(InitialMousePos)
         InitialRoundedWorldPos.X = ToGrid(InitialRoundedWorldPos.X)
         InitialRoundedWorldPos.Y = ToGrid(InitialRoundedWorldPos.Y)
 
-        RaiseEvent DeltaChanged(New PointF(0, 0))
+        RaiseEvent DeltaChanged(PointF.Empty)
 
         If e.Button = Windows.Forms.MouseButtons.Left Then
             Select Case Mode
@@ -281,8 +280,7 @@ Public Class Viewport
         End If
     End Sub
     Private Sub Viewport_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseMove
-        Dim MouseWorldPos As PointF = CoordsFromScreen(e.Location)
-        Dim NewPos As PointF = MouseWorldPos
+        Dim NewPos As PointF = CoordsFromScreen(e.Location)
         NewPos.X = ToGrid(NewPos.X)
         NewPos.Y = ToGrid(NewPos.Y)
 
@@ -290,7 +288,7 @@ Public Class Viewport
         If (e.Button <> Windows.Forms.MouseButtons.None) Or (Mode = EMode.DrawFreeform And CurrentShape.Count > 0) Then
             RaiseEvent DeltaChanged(SubtractPoint(NewPos, InitialRoundedWorldPos))
         Else
-            RaiseEvent DeltaChanged(New PointF(0, 0))
+            RaiseEvent DeltaChanged(PointF.Empty)
         End If
 
         If e.Button = Windows.Forms.MouseButtons.None Then
@@ -512,7 +510,6 @@ Public Class Viewport
         ' end. The two swaps reorder them to top-left, top-right, bottom-right, bottom-left,
         ' whichever way the drag went.
         If Mode = EMode.DrawRectangle Then
-            'Рекитфи
             If CurrentShape(3).Y < CurrentShape(0).Y Then
                 ListSwap(CurrentShape, 3, 0)
                 ListSwap(CurrentShape, 1, 2)
@@ -813,7 +810,7 @@ Public Class Viewport
 
     Private Sub menuActorProps_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuActorProps.Click
         Dim HasSelected As Boolean = False
-        Dim HasOneSelected As Actor = Nothing
+        Dim OnlySelected As Actor = Nothing
 
         For Each Actor As Actor In Globals.Level.Actors
             If Actor.Info.IsSelected Then
@@ -821,13 +818,13 @@ Public Class Viewport
                 ' actor ends the handler.
                 If HasSelected Then Exit Sub
                 HasSelected = True
-                HasOneSelected = Actor
+                OnlySelected = Actor
             End If
         Next
         If Not HasSelected Then Exit Sub
 
-        If ActorPropsForm.ShowForActor(HasOneSelected) Then
-            HasOneSelected.LoadActorInfo()
+        If ActorPropsForm.ShowForActor(OnlySelected) Then
+            OnlySelected.LoadActorInfo()
             Me.Refresh()
         End If
     End Sub
