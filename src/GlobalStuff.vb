@@ -13,8 +13,7 @@ Public Module GlobalStuff
 		Return (v1.X*v2.X + v1.Y*v2.Y + v1.Z*v2.Z)
 	End Function
 	Public Function Cross(v1 As GlobalStuff.Vector, v2 As GlobalStuff.Vector) As GlobalStuff.Vector
-		Dim result As New GlobalStuff.Vector(v1.Y*v2.Z - v1.Z*v2.Y, v1.Z*v2.X - v1.X*v2.Z, v1.X*v2.Y - v1.Y*v2.X)
-		Return result
+		Return New GlobalStuff.Vector(v1.Y*v2.Z - v1.Z*v2.Y, v1.Z*v2.X - v1.X*v2.Z, v1.X*v2.Y - v1.Y*v2.X)
 	End Function
 	
 	Public Function GetStructValue(struct As String, var As String) As String
@@ -22,7 +21,7 @@ Public Module GlobalStuff
 		var &= "="
 		
 		' Try to find the variable in the struct
-		Dim pos As System.Int32 = struct.IndexOf(var, System.StringComparison.OrdinalIgnoreCase)
+		Dim pos As Integer = struct.IndexOf(var, System.StringComparison.OrdinalIgnoreCase)
 		If pos = -1 Then
 			' Variable wasn't found, return an empty String
 			Return ""
@@ -30,8 +29,8 @@ Public Module GlobalStuff
 		
 		' The value ends at the next ',' or ')'
 		pos += var.Length
-		Dim endPos As System.Int32 = struct.IndexOf(",", pos)
-		Dim endPosB As System.Int32 = struct.IndexOf(")", pos)
+		Dim endPos As Integer = struct.IndexOf(",", pos)
+		Dim endPosB As Integer = struct.IndexOf(")", pos)
 		If endPos = -1 Then
 			' No ',' found, the value runs to the end of the string
 			endPos = struct.Length
@@ -41,7 +40,7 @@ Public Module GlobalStuff
 			endPosB = struct.Length
 		End If
 		
-		Dim min As System.Int32 = Math.Min(endPos, endPosB)
+		Dim min As Integer = Math.Min(endPos, endPosB)
 		Dim value As String = struct.Substring(pos, min - pos)
 		
 		' Return value
@@ -187,7 +186,7 @@ Public Module GlobalStuff
 			line = line.Substring( line.IndexOf(" "c))
 			line = line.Trim
 			
-			Dim components As String() = line.Split(New Char(0) { ","c })
+			Dim components As String() = line.Split(","c)
 			Dim i As Integer
 			For i = 0 To components.GetUpperBound(0)
 				components(i) = components(i).Trim
@@ -283,7 +282,7 @@ Public Module GlobalStuff
 							result.AppendLine(Space(indent) & "TextureV " & poly.TextureV.ToBrushString)
 						End If
 						If poly.UPan <> 0 Or poly.VPan <> 0 Then
-							result.AppendLine(Space(indent) & "Pan U=" & CInt(poly.UPan) & " V=" & CInt(poly.VPan))
+							result.AppendLine(Space(indent) & "Pan U=" & poly.UPan & " V=" & poly.VPan)
 						End If
 						
 						For Each ver As GlobalStuff.Vector In poly.Verts
@@ -700,7 +699,7 @@ Public Module GlobalStuff
 		Public Sub ResetOrigin()
 			'Sets the Origin value to the average of all the vertex locations
 			
-			Dim totals As New GlobalStuff.Vector(0f, 0f, 0f)
+			Dim totals As GlobalStuff.Vector = GlobalStuff.Vector.Zero
 			For Each v As GlobalStuff.Vector In Verts
 				totals += v
 			Next
@@ -730,8 +729,6 @@ Public Module GlobalStuff
 		End Sub
 		Public Sub New(propString As String, defX As Single, defY As Single, defZ As Single)
 			Dim strX, strY, strZ As String
-			strX = "" : strY = "" : strZ = ""
-			
 			strX = GetStructValue(propString, "X")
 			strY = GetStructValue(propString, "Y")
 			strZ = GetStructValue(propString, "Z")
@@ -747,39 +744,33 @@ Public Module GlobalStuff
 		
 		Public Shared Operator+ (lhs As GlobalStuff.Vector, rhs As GlobalStuff.Vector) As GlobalStuff.Vector
 			'Addition
-			Dim result As New GlobalStuff.Vector(lhs.X + rhs.X, lhs.Y + rhs.Y, lhs.Z + rhs.Z)
-			Return result
+			Return New GlobalStuff.Vector(lhs.X + rhs.X, lhs.Y + rhs.Y, lhs.Z + rhs.Z)
 		End Operator
 		Public Shared Operator- (lhs As GlobalStuff.Vector, rhs As GlobalStuff.Vector) As GlobalStuff.Vector
 			'Subtraction
-			Dim result As New GlobalStuff.Vector(lhs.X - rhs.X, lhs.Y - rhs.Y, lhs.Z - rhs.Z)
-			Return result
+			Return New GlobalStuff.Vector(lhs.X - rhs.X, lhs.Y - rhs.Y, lhs.Z - rhs.Z)
 		End Operator
 		Public Shared Operator* (lhs As GlobalStuff.Vector, rhs As Single) As GlobalStuff.Vector
 			'Multiply by a single value
-			Dim result As New GlobalStuff.Vector(lhs.X * rhs, lhs.Y * rhs, lhs.Z * rhs)
-			Return result
+			Return New GlobalStuff.Vector(lhs.X * rhs, lhs.Y * rhs, lhs.Z * rhs)
 		End Operator
 		Public Shared Operator* (lhs As Single, rhs As GlobalStuff.Vector) As GlobalStuff.Vector
 			'For commutativity
-			Dim result As New GlobalStuff.Vector(rhs.X * lhs, rhs.Y * lhs, rhs.Z * lhs)
-			Return result
+			Return New GlobalStuff.Vector(rhs.X * lhs, rhs.Y * lhs, rhs.Z * lhs)
 		End Operator
 		Public Shared Operator* (lhs As GlobalStuff.Vector, rhs As GlobalStuff.Vector) As GlobalStuff.Vector
 			'Scales the left vector by the right vector
-			Dim result As New GlobalStuff.Vector(rhs.X * lhs.X, rhs.Y * lhs.Y, rhs.Z * lhs.Z)
-			Return result
+			Return New GlobalStuff.Vector(rhs.X * lhs.X, rhs.Y * lhs.Y, rhs.Z * lhs.Z)
 		End Operator
 		Public Shared Operator/ (lhs As GlobalStuff.Vector, rhs As Single) As GlobalStuff.Vector
 			'Divison by a single value
-			Dim result As New GlobalStuff.Vector(lhs.X / rhs, lhs.Y / rhs, lhs.Z / rhs)
-			Return result
+			Return New GlobalStuff.Vector(lhs.X / rhs, lhs.Y / rhs, lhs.Z / rhs)
 		End Operator
 		
 		Public Function Rotate(r As GlobalStuff.Rotator) As GlobalStuff.Vector
 			'Returns a vector with the same length, but a different angle
 			
-			Dim result = Me.MemberwiseClone()
+			Dim result As GlobalStuff.Vector = Me
 			Dim a, a1, a2, b, b1, b2, c, c1, c2 As Double
 			
 			'((pitch / 65536) * 2.0) * PI
@@ -887,7 +878,7 @@ Public Module GlobalStuff
 		End Function
 		
 		Public Function Sheer(axis As ESheerAxis, rate As Single) As GlobalStuff.Vector
-			Dim result As Object = Me.MemberwiseClone()
+			Dim result As GlobalStuff.Vector = Me
 			
 			rate = FSheerSnap(rate)
 			Select Case axis
@@ -927,8 +918,6 @@ Public Module GlobalStuff
 		End Sub
 		Public Sub New(propString As String)
 			Dim strPitch, strYaw, strRoll As String
-			strPitch = "" : strYaw = "" : strRoll = ""
-			
 			strPitch = GetStructValue(propString, "Pitch")
 			strYaw = GetStructValue(propString, "Yaw")
 			strRoll = GetStructValue(propString, "Roll")
