@@ -64,8 +64,7 @@ Module Maths
 	''' direction's frame: (0, 1) / (0, 1) = (1, 0). A zero b divides by zero.
 	''' </summary>
 	Public Function ComplexDiv(ByVal a As PointF, ByVal b As PointF) As PointF
-		Dim output As New PointF((a.X * b.X + a.Y * b.Y) / (b.X * b.X + b.Y * b.Y), (a.Y * b.X - a.X * b.Y) / (b.X * b.X + b.Y * b.Y))
-		Return output
+		Return New PointF((a.X * b.X + a.Y * b.Y) / (b.X * b.X + b.Y * b.Y), (a.Y * b.X - a.X * b.Y) / (b.X * b.X + b.Y * b.Y))
 	End Function
 
 	Public Function Mod2(ByVal x As Integer, ByVal divisor As Integer) As Integer
@@ -110,9 +109,7 @@ Module Maths
         Dim Q1 As PointF = Lerp(P1, P2, pos)
         Dim Q2 As PointF = Lerp(P2, P3, pos)
 
-        Dim B As PointF = Lerp(Q1, Q2, pos)
-
-        Return B
+        Return Lerp(Q1, Q2, pos)
     End Function
 
 	'If you place a line segment horizontally in your view, 1 pixel high for 1 pixel wide and has extends infinitely in each direction, then Behind
@@ -170,8 +167,7 @@ Module Maths
 
 		Public Function GetVert(ByVal index As Integer) As ProcessedVert
 			'Wraps
-			Dim i As Integer = Wrap(index)
-			Return Me.Verts.Item(i)
+			Return Me.Verts.Item(Wrap(index))
 		End Function
 
 		Public Function Wrap(ByVal index As Integer) As Integer
@@ -267,8 +263,8 @@ Module Maths
 		'1 pixel wide, two concave vertices can share the same space, meaning the B vertex runs parallel to the line extended from the A vertex.
 
 		'Begin
-		Dim io As New ProcessedPolygon(pts)
-		' Collects the cut-off pieces in order; the convex remainder of io is appended last.
+		Dim remainder As New ProcessedPolygon(pts)
+		' Collects the cut-off pieces in order; the convex remainder is appended last.
 		Dim survivors As New List(Of ProcessedPolygon)
 
 		Dim count As Integer = 0
@@ -279,10 +275,10 @@ Module Maths
 			'Loop until we run out of concave vertices
 
 			'For each vertex not on an inner edge, create a new ProcessedVert
-			For x = 0 To io.Verts.Count - 1
+			For x = 0 To remainder.Verts.Count - 1
 				' Concavity depends on the current neighbours, so it is recomputed after every
 				' cut.
-				io.Verts(x).ConcaveVert = Behind(io.GetVert(x - 1).Vert, io.GetVert(x).Vert, io.GetVert(x + 1).Vert)
+				remainder.Verts(x).ConcaveVert = Behind(remainder.GetVert(x - 1).Vert, remainder.GetVert(x).Vert, remainder.GetVert(x + 1).Vert)
 			Next
 
 			'The index of the farthest vertex
@@ -291,15 +287,15 @@ Module Maths
 			'Whether further vertices have concave vertices
 			Dim foundVertex As Boolean = False
 
-			For x = 0 To io.Verts.Count - 1
-				If io.GetVert(x).ConcaveVert Then
+			For x = 0 To remainder.Verts.Count - 1
+				If remainder.GetVert(x).ConcaveVert Then
 					'If this vert is concave
 					foundVertex = True
 
 					'We will discount the vertex if the line next to it is concave.
 					Dim delta As Integer = 0
-					Dim tryLeft As Boolean = Not io.GetVert(x - 1).ConcaveVert
-					Dim tryRight As Boolean = Not io.GetVert(x + 1).ConcaveVert
+					Dim tryLeft As Boolean = Not remainder.GetVert(x - 1).ConcaveVert
+					Dim tryRight As Boolean = Not remainder.GetVert(x + 1).ConcaveVert
 RetryDirection:
 					If tryLeft Then
 						delta = -1
@@ -331,14 +327,14 @@ RetryDirection:
 						Do
 							' Xor inverts the side test when walking forward, because the
 							' reference edge then runs against the vertex order.
-							If Behind(io.GetVert(masterfar + delta).Vert, io.GetVert(masterfar).Vert, io.GetVert(secondary).Vert) Xor delta = 1 Then
+							If Behind(remainder.GetVert(masterfar + delta).Vert, remainder.GetVert(masterfar).Vert, remainder.GetVert(secondary).Vert) Xor delta = 1 Then
 								' Step back to the last vertex that passed the tests.
 								secondary += -delta
 								foundStop = True
-							ElseIf io.IntersectsWithAny(io.GetVert(masterfar).Vert, io.GetVert(secondary).Vert) Then
+							ElseIf remainder.IntersectsWithAny(remainder.GetVert(masterfar).Vert, remainder.GetVert(secondary).Vert) Then
 								secondary += -delta
 								foundStop = True
-							ElseIf io.GetVert(secondary).ConcaveVert Then
+							ElseIf remainder.GetVert(secondary).ConcaveVert Then
 								'Is  concave, so stop
 								foundStop = True
 							Else
@@ -379,11 +375,11 @@ RetryDirection:
 							' with 6 vertices, masterfar 1 and secondary -2 copy vertices 4, 5, 0
 							' and 1.
 							For n = secondary To masterfar
-								preserve.Verts.Add(io.GetVert(n).Clone)
+								preserve.Verts.Add(remainder.GetVert(n).Clone)
 							Next
 						Else
 							For n = masterfar To secondary
-								preserve.Verts.Add(io.GetVert(n).Clone)
+								preserve.Verts.Add(remainder.GetVert(n).Clone)
 							Next
 						End If
 
@@ -392,25 +388,25 @@ RetryDirection:
 						survivors.Add(preserve)
 
 						'Set the first point be an inner edge
-						io.GetVert(If(delta = -1, secondary, masterfar)).InnerEdge = True
+						remainder.GetVert(If(delta = -1, secondary, masterfar)).InnerEdge = True
 
 						'Get between b and AB, except edge
 						Dim arrDeletes() As Boolean
 						' The flags use wrapped indices; in the example above, n runs from -1 to 0
 						' and marks vertices 5 and 0.
-						ReDim arrDeletes(0 To (io.Verts.Count - 1))
+						ReDim arrDeletes(0 To (remainder.Verts.Count - 1))
 						If delta = -1 Then
 							For n = secondary + 1 To masterfar - 1
-								arrDeletes(io.Wrap(n)) = True
+								arrDeletes(remainder.Wrap(n)) = True
 							Next
 						Else
 							For n = masterfar + 1 To secondary - 1
-								arrDeletes(io.Wrap(n)) = True
+								arrDeletes(remainder.Wrap(n)) = True
 							Next
 						End If
 
 						'Remove List Elements
-						Utils.RemoveListElements(arrDeletes, io.Verts)
+						Utils.RemoveListElements(arrDeletes, remainder.Verts)
 
 						' Vertex indices are stale after the removal, so the pass ends here.
 						Exit For
@@ -418,11 +414,11 @@ RetryDirection:
 				End If
 			Next
 
-			' No concave vertex is left, so io itself is convex.
+			' No concave vertex is left, so remainder itself is convex.
 			If foundVertex = False Then
 				'Reached the end of the polygon
 				'Add the leftover polygons to the polygon
-				survivors.Add(io)
+				survivors.Add(remainder)
 				Return survivors
 			End If
 
