@@ -165,7 +165,7 @@ Public Module Globals
             Case EBuildMode.ExtrudeToPoint
                 doside(-Height / 2, False)
                 ' Every wall meets at one apex above relativeOrigin.
-                Dim top2 As New Vector(relativeOrigin.X, relativeOrigin.Y, Height / 2)
+                Dim apex As New Vector(relativeOrigin.X, relativeOrigin.Y, Height / 2)
                 For Each proc As Maths.ProcessedPolygon In processed
                     For i As Integer = 0 To proc.Verts.Count - 1
                         If proc.Verts.Item(i).InnerEdge Then Continue For
@@ -176,7 +176,7 @@ Public Module Globals
                         Dim poly As New Polygon
                         poly.Verts.Add(New Vector(p1.X, p1.Y, -Height / 2))
                         poly.Verts.Add(New Vector(p2.X, p2.Y, -Height / 2))
-                        poly.Verts.Add(top2)
+                        poly.Verts.Add(apex)
                         brush.Model.PolyList.Add(poly)
                     Next
                 Next
@@ -309,7 +309,7 @@ Public Module Globals
                                   End Sub)
 
         ' When nothing was pasted, c is 0, but the second pass then visits no actor.
-        averagePoint /= CSng(c)
+        averagePoint /= c
         Call ForEachSelectedActor(Sub(ByVal act As Actor)
                                       ' The shift is snapped, so the centroid lands near pos. For
                                       ' example, centroid (40,40) and pos (100,10) on a 16 grid

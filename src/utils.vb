@@ -1,9 +1,9 @@
 Imports System.Globalization
 
 Friend Module Utils
-    Function GetStringPart(ByVal str As String, ByVal begin As Integer, ByVal endd As Integer) As String
-        ' endd is inclusive, so begin 2 and endd 4 return three characters.
-        Return str.Substring(begin, endd - begin + 1)
+    Function GetStringPart(ByVal str As String, ByVal begin As Integer, ByVal lastIndex As Integer) As String
+        ' lastIndex is inclusive, so begin 2 and lastIndex 4 return three characters.
+        Return str.Substring(begin, lastIndex - begin + 1)
     End Function
 
     Function GetStringAfter(ByVal str As String, ByVal part As String) As String
